@@ -771,7 +771,7 @@ Module Module_Main
                 Return retValue
             End Try
             ReceiveData()
-            If cMailNo = 0 Then
+            If Apop = 0 Then
                 SendData("USER " & strPop3Account & vbCrLf)
                 ReceiveData()
                 If _recMsg.StartsWith("+OK") Then
@@ -1003,7 +1003,7 @@ Module Module_Main
                 'Header.Date抽出
                 strHeaderDate = getDate(tmpHeader, ReadStr)
                 'Header.From抽出
-                strHeaderFrom = getHeaderFrom()
+                strHeaderFrom = getFromAddress()
 
                 '迷惑メール対策処理
                 Dim Checking As Boolean = False
@@ -1349,7 +1349,7 @@ Module Module_Main
                 'Header.Date抽出
                 strHeaderDate = getDate(tmpHeader, ReadStr)
                 'Header.From抽出
-                strHeaderFrom = getHeaderFrom()
+                strHeaderFrom = getFromAddress()
 
                 '迷惑メール対策処理
                 Dim Checking As Boolean = False
@@ -4357,5 +4357,160 @@ SkipOut:
             MessageBox.Show("setTextStrの処理でエラーが発生しました。", _AssemblyName, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Function
+
+    '*********************************************************
+    '     ファイルの存在確認
+    '*********************************************************
+    Public Function FileExists(ByVal path As String) As Boolean
+        Return System.IO.File.Exists(path)
+    End Function
+
+    '*********************************************************
+    '     件名（Subject）の取得
+    '*********************************************************
+    Public Function getHeaderSubject() As String
+        ' Decodes the Subject header of the global tmpHeader like getFromAddress decodes From:
+        ' folded continuation lines are joined, =?charset?B/Q?...?= words are decoded in their
+        ' charset (white space between two words dropped), and raw ISO-2022-JP is converted.
+        ' Returns "" when no Subject line follows a CRLF.
+        Try
+            Dim StartPos As Integer = tmpHeader.ToLower.IndexOf(vbCrLf & "subject:")
+            If StartPos = -1 Then
+                Return ""
+            End If
+            StartPos = StartPos + 10
+            Dim EndPos As Integer = tmpHeader.IndexOf(vbCrLf, StartPos)
+            Do While EndPos >= 0 AndAlso EndPos + 2 < tmpHeader.Length AndAlso (tmpHeader(EndPos + 2) = " "c Or tmpHeader(EndPos + 2) = vbTab)
+                EndPos = tmpHeader.IndexOf(vbCrLf, EndPos + 2)
+            Loop
+            If EndPos = -1 Then
+                EndPos = tmpHeader.Length
+            End If
+
+            Dim strSubject As String = tmpHeader.Substring(StartPos, EndPos - StartPos).Replace(vbCrLf, "")
+            strSubject = System.Text.RegularExpressions.Regex.Replace(strSubject, "\?=\s+=\?", "?==?")
+            strSubject = System.Text.RegularExpressions.Regex.Replace(strSubject, "=\?([^?]+)\?([BbQq])\?([^?]*)\?=",
+                Function(m As System.Text.RegularExpressions.Match)
+                    If m.Groups(2).Value.ToUpper = "B" Then
+                        Return ToSjis_ConvB(Base64Decode(m.Groups(3).Value), m.Groups(1).Value)
+                    End If
+                    Return DecodeQPCharset(m.Groups(3).Value.Replace("_", " "), m.Groups(1).Value)
+                End Function)
+            If strSubject.IndexOf(Chr(27) & Chr(36) & Chr(66)) >= 0 Then
+                strSubject = ToSjis_Conv(strSubject, "iso-2022-jp")
+            End If
+            Return strSubject.Trim
+        Catch ex As Exception
+            Return ""
+        End Try
+    End Function
+
+    '*********************************************************
+    '     デコード処理
+    '*********************************************************
+    Public Function Base64Decode(ByVal text As String) As Byte()
+        Return Convert.FromBase64String(text.Trim)
+    End Function
+
+    ''' <summary>
+    ''' Code page of a charset name in any case; UTF-8's for an unknown or empty name. Example:
+    ''' iso-2022-jp gives 50220 and shift_jis 932.
+    ''' </summary>
+    Public Function getCodePage(ByVal charset As String) As Integer
+        Try
+            Return System.Text.Encoding.GetEncoding(charset.Trim.ToLower).CodePage
+        Catch ex As Exception
+            Return System.Text.Encoding.UTF8.CodePage
+        End Try
+    End Function
+
+    Public Function ToSjis_ConvB(ByVal bytes As Byte(), ByVal charset As String) As String
+        Return System.Text.Encoding.GetEncoding(getCodePage(charset)).GetString(bytes)
+    End Function
+
+    ''' <summary>
+    ''' Takes each character of text as one received octet and decodes the octets in charset; this
+    ''' is how 7bit ISO-2022-JP text becomes Japanese. Text holding a character above 255 has been
+    ''' decoded already and comes back as it is.
+    ''' </summary>
+    Public Function ToSjis_Conv(ByVal text As String, ByVal charset As String) As String
+        Dim bytes(text.Length - 1) As Byte
+        For i As Integer = 0 To text.Length - 1
+            If AscW(text(i)) > 255 Then
+                Return text
+            End If
+            bytes(i) = CByte(AscW(text(i)))
+        Next
+        Return ToSjis_ConvB(bytes, charset)
+    End Function
+
+    ''' <summary>
+    ''' Quoted-printable: =XX becomes that octet, "=" before a line break joins the two lines, and
+    ''' the octets are decoded in charset. Any other "=" stays as it is.
+    ''' </summary>
+    Public Function DecodeQPCharset(ByVal text As String, ByVal charset As String) As String
+        Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding(getCodePage(charset))
+        Dim bytes As New List(Of Byte)
+        Dim i As Integer = 0
+        Do While i < text.Length
+            If text(i) = "="c AndAlso text.Substring(i + 1).StartsWith(vbCrLf) Then
+                i = i + 3
+            ElseIf text(i) = "="c AndAlso i + 2 < text.Length AndAlso Uri.IsHexDigit(text(i + 1)) AndAlso Uri.IsHexDigit(text(i + 2)) Then
+                bytes.Add(Convert.ToByte(text.Substring(i + 1, 2), 16))
+                i = i + 3
+            Else
+                bytes.AddRange(If(AscW(text(i)) > 255, enc.GetBytes(text(i)), New Byte() {CByte(AscW(text(i)))}))
+                i = i + 1
+            End If
+        Loop
+        Return enc.GetString(bytes.ToArray)
+    End Function
+
+    Public Function DecodeQP(ByVal text As String) As String
+        Return DecodeQPCharset(text, "utf-8")
+    End Function
+
+    ''' <summary>
+    ''' HTML to plain text: tags removed, entities decoded.
+    ''' </summary>
+    Public Function UntaggedText(ByVal html As String) As String
+        Return System.Net.WebUtility.HtmlDecode(System.Text.RegularExpressions.Regex.Replace(html, "<[^>]*>", ""))
+    End Function
+
+    ''' <summary>
+    ''' The MIME part after the first delimiter found at or after start: from the line after that
+    ''' delimiter to just before the next one. Returns "" when there is no delimiter.
+    ''' </summary>
+    Public Function PartExtract(ByVal text As String, ByVal boundary As String, ByVal start As Integer) As String
+        Dim Pos As Integer = text.IndexOf(boundary, start)
+        If Pos = -1 Then
+            Return ""
+        End If
+        Pos = text.IndexOf(vbCrLf, Pos)
+        If Pos = -1 Then
+            Return ""
+        End If
+        Pos = Pos + 2
+        Dim ePos As Integer = text.IndexOf(boundary, Pos)
+        If ePos = -1 Then
+            ePos = text.Length
+        End If
+        Return text.Substring(Pos, ePos - Pos)
+    End Function
+
+    '*********************************************************
+    '     CSV出力
+    '*********************************************************
+    Public Sub ExportCSV(ByVal ds As DataSet, ByVal tableName As String, ByVal fileName As String)
+        ' One line for the column names, then one a row; every field double-quoted.
+        Dim table As DataTable = ds.Tables(tableName)
+        Dim quote As Func(Of Object, String) = Function(v) """" & CStr(If(IsDBNull(v), "", v)).Replace("""", """""") & """"
+        Using writer As New System.IO.StreamWriter(fileName, False, System.Text.Encoding.UTF8)
+            writer.WriteLine(String.Join(",", table.Columns.Cast(Of DataColumn).Select(Function(col) quote(col.ColumnName))))
+            For Each row As DataRow In table.Rows
+                writer.WriteLine(String.Join(",", row.ItemArray.Select(quote)))
+            Next
+        End Using
+    End Sub
 
 End Module
