@@ -59,6 +59,7 @@ Friend Class ConnectList
                 Case RuleCount - 1
                     ' After shifting, the last used slot is empty and is cleared so the load scan
                     ' and the refresh loops stop there.
+                    RuleID(k) = 0
                     Validity(k) = 0
                     SettingName(k) = ""
                     Server(k) = ""
@@ -75,6 +76,7 @@ Friend Class ConnectList
                     WhiteList(k) = ""
                 Case Is >= i
                     '一番下、または中間の時はそれより下レコードを削除オブジェクト上にそれより上を挿入する
+                    RuleID(k) = RuleID(k + 1)
                     Validity(k) = Validity(k + 1)
                     SettingName(k) = SettingName(k + 1)
                     Server(k) = Server(k + 1)

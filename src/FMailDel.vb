@@ -147,7 +147,7 @@ Partial Friend Class FMailDel
         Else
             POP3PortNum = CShort(Me.SelectPOP3Port.Text) 'Ver4.9.0.0-14
         End If
-        If Me.SelectAPOP.Text = "True" Then
+        If CBool(Me.SelectAPOP.Text) Then
             Apop = 1
         Else
             Apop = 0

@@ -69,11 +69,11 @@ Friend Class RegLicense
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Dim strKey As String = SerialKey.Text.Trim
 
-        ' The key is made from the group name when one is set, as FMailDel_Load checks it.
         If DishonestCheck(strKey) = 1 Then
             MessageBox.Show("このシリアルキーは使用できません。", _AssemblyName, MessageBoxButtons.OK, MessageBoxIcon.Stop)
             Exit Sub
         End If
+        ' The key is made from the group name when one is set, as FMailDel_Load checks it.
         If String.IsNullOrEmpty(RegGroupName) Then
             SerialCode = Serial_Formation(RegUserName, RegCodeNumber, 1)
         Else
