@@ -1233,9 +1233,8 @@ Module Module_Main
                 Loop While strUidl.IndexOf(vbCrLf & "." & vbCrLf) + 1 <= 0 AndAlso rMsg <> ""
 
                 If strUidl.StartsWith("+OK") Then
-                    ' On this path the +OK status line is not removed before the list goes to
-                    ' LastReadMsgNo; only the terminator is collapsed.
-                    tmpUidl = strUidl
+                    ' Drops the +OK status line as the plain path does, and collapses the terminator.
+                    tmpUidl = strUidl.Substring(strUidl.IndexOf(vbCrLf) + 1)
                     tmpUidl = Replace(tmpUidl, vbCrLf & "." & vbCrLf, vbCrLf)
 
                     '既に読み込んでいるメール数を取得する
@@ -1787,11 +1786,11 @@ Module Module_Main
                     Dim c1 As Byte()
                     Dim strHead As String
                     Dim strBody As String
-                    ' InStr is 1-based: strHead runs up to and including the CR of the blank line,
-                    ' and the body starts after CRLF CRLF. Line breaks are removed before the
-                    ' Base64 decode.
-                    strHead = Mid(rScript, 1, InStr(rScript, vbCrLf & vbCrLf))
-                    strBody = Mid(rScript, InStr(rScript, vbCrLf & vbCrLf) + 4)
+                    ' InStrRev is 1-based: strHead runs up to and including the CR of the last
+                    ' blank line, so a part's own header stays in it, and the body starts after
+                    ' CRLF CRLF. Line breaks are removed before the Base64 decode.
+                    strHead = Mid(rScript, 1, InStrRev(rScript, vbCrLf & vbCrLf))
+                    strBody = Mid(rScript, InStrRev(rScript, vbCrLf & vbCrLf) + 4)
                     strBody = Replace(strBody, vbCrLf, "")
                     c1 = Base64Decode(strBody)
                     rScript = strHead + vbCrLf + vbCrLf + ToSjis_ConvB(c1, strHeaderChar) + vbCrLf
@@ -1859,10 +1858,10 @@ Module Module_Main
                             Dim head As String = Mid(charStr, 1, InStr(charStr, vbCrLf & vbCrLf))
                             Dim body As String = Mid(charStr, InStr(charStr, vbCrLf & vbCrLf) + 4)
 
-                            ' Base64 bodies are read as UTF-8 whatever charset the part declares.
+                            ' Base64 bodies are read in the part's charset.
                             ' Convert.FromBase64String ignores the CR/LF line breaks in the body.
                             B64data = Convert.FromBase64String(body)
-                            ret = System.Text.Encoding.UTF8.GetString(B64data)
+                            ret = System.Text.Encoding.GetEncoding(enc).GetString(B64data)
                         Else
                             ret = charStr
                         End If

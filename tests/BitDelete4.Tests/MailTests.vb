@@ -117,6 +117,63 @@ Public Class MailTests
     End Sub
 
     <Fact>
+    Public Sub NewMailOnlyOverSslListsOnlyNewMail()
+        UI.Run(Sub()
+                   ResetState()
+                   ClearMaildir()
+                   SaveRule(1, "other")
+                   SaveRule(0, "rule", "995")
+                   NewMsgOnly(0) = "1"
+                   ClassRegistry.setRegistryValue()
+                   Deliver("first@example.jp", "one")
+                   Deliver("second@example.jp", "two")
+                   Using answerer As New DialogAnswerer
+                       MainForm.Show()
+                       Fetch("rule")
+                       Assert.Equal(2, Rows.Count)
+                       MainForm.SelectRule.SelectedItem = "other"
+                       Fetch("rule")
+                       Assert.Empty(Rows)
+                       Assert.Equal("未読メールがありません（待機中）", MainForm.lblInfo.Text)
+                       Deliver("third@example.jp", "three")
+                       MainForm.SelectRule.SelectedItem = "other"
+                       Fetch("rule")
+                       Assert.Equal({"3"}, Rows.Select(Function(row) row(0)))
+                       MainForm.Close()
+                   End Using
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' A multipart message whose text/plain part is Shift_JIS in Base64, beside an HTML part.
+    ''' </summary>
+    <Theory>
+    <InlineData("multipart/alternative")>
+    <InlineData("multipart/mixed")>
+    Public Sub Base64TextPartIsShownInItsCharset(ByVal contentType As String)
+        UI.Run(Sub()
+                   ResetState()
+                   ClearMaildir()
+                   SaveRule(0, "rule")
+                   Dim mail As String = "From: taro@example.jp" & vbCrLf & "To: bitdelete@localhost" & vbCrLf & "Subject: part" & vbCrLf &
+                       "MIME-Version: 1.0" & vbCrLf & "Content-Type: " & contentType & "; boundary=""XYZ""" & vbCrLf & vbCrLf &
+                       "--XYZ" & vbCrLf & "Content-Type: text/plain; charset=Shift_JIS" & vbCrLf & "Content-Transfer-Encoding: base64" & vbCrLf & vbCrLf &
+                       Convert.ToBase64String(Text.Encoding.GetEncoding(932).GetBytes("シフトJISの本文です。"), Base64FormattingOptions.InsertLineBreaks) & vbCrLf &
+                       "--XYZ" & vbCrLf & "Content-Type: text/html; charset=Shift_JIS" & vbCrLf & vbCrLf & "<p>html</p>" & vbCrLf & "--XYZ--" & vbCrLf
+                   IO.File.WriteAllText(Maildir & "/new/part.test." & Now.Ticks, mail)
+                   Using answerer As New DialogAnswerer
+                       MainForm.Show()
+                       Fetch("rule")
+                       MainForm.MailHeaderList.Items(0).Selected = True
+                       MainForm.ToolStripButton2.PerformClick()
+                       Assert.Contains("Subject: part", MainForm.txtHonbun.Text)
+                       Assert.Contains("シフトJISの本文です。", MainForm.txtHonbun.Text)
+                       MainForm.Close()
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TrialDeletesOnlyAmongTheFirstTenRows()
         UI.Run(Sub()
                    ResetState()
