@@ -47,6 +47,11 @@ Friend Class ConnectList
                 Exit For
             End If
         Next
+        ' A row whose text names no stored setting (after a label edit) deletes nothing.
+        If i = RuleCount Then
+            MessageBox.Show("削除する接続先設定をリストから選択してください。", _AssemblyName, MessageBoxButtons.OK, MessageBoxIcon.Stop)
+            Exit Sub
+        End If
 
         '設定の削除
         For k = 0 To RuleCount - 1

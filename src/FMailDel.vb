@@ -37,6 +37,8 @@ Partial Friend Class FMailDel
             ListNo = 0
             For ListNo = 0 To intListCount - 1
                 ReturnFlag = SendDelete(DelList(ListNo))
+                ' A refused DELE ends the session, so the row stays and no later mail is tried.
+                If ReturnFlag <> 0 Then Exit For
                 intCnt = MailHeaderList.Items.Count
                 '一時保存していたリスト情報（メールNo）と一致するリストの箇所を削除
                 For lngMailNo = 0 To intCnt - 1
@@ -214,7 +216,7 @@ Partial Friend Class FMailDel
         Dim normal_version, current_version As Integer
         Try
             strAppDataPath = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) & "\Pelvolor\BitDelete4"
-            userProfile = System.Environment.UserName & "\AppData\Local\VisualStore\Program Files\BitDelete4"
+            userProfile = System.Environment.GetFolderPath(System.Environment.SpecialFolder.UserProfile) & "\AppData\Local\VisualStore\Program Files\BitDelete4"
             If Not System.IO.Directory.Exists(strAppDataPath) Then
                 System.IO.Directory.CreateDirectory(strAppDataPath & "\")
             End If
@@ -413,10 +415,11 @@ Partial Friend Class FMailDel
         Try
             arr = System.Environment.GetCommandLineArgs()
             For Each word In arr
-                ' Every argument overwrites AutoFlag, and the first argument is the program path,
-                ' so "--auto" takes effect only as the last argument.
+                ' The first argument is the program path. "--auto" anywhere sets AutoFlag and ends
+                ' the scan, so a later argument cannot reset it.
                 If word.StartsWith("--auto") Then
                     AutoFlag = 1
+                    Exit For
                 Else
                     AutoFlag = 0
                 End If

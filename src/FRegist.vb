@@ -207,10 +207,9 @@ Friend Class FRegist
                     Me.POP3Server.Text = Server(i)
                     Me.POP3Account.Text = Account(i)
                     Me.POP3PassWord.Text = Passwd(i)
-                    Me.POP3Port.Text = Port(i)
-                    ' Setting Checked here raises SSLCheck_CheckedChanged, which replaces the port
-                    ' loaded just above with 995. Setting ApopCheck likewise forces 110. Unchecked
-                    ' raises nothing, because FormDataClear already left both boxes unchecked.
+                    ' Setting Checked here raises SSLCheck_CheckedChanged, which sets 995, and
+                    ' ApopCheck likewise sets 110, so the stored port is loaded after both boxes.
+                    ' Unchecked raises nothing, because FormDataClear already left both unchecked.
                     If SslCon(i) Then
                         Me.SSLCheck.CheckState = System.Windows.Forms.CheckState.Checked
                     Else
@@ -221,6 +220,7 @@ Friend Class FRegist
                     Else
                         Me.ApopCheck.CheckState = System.Windows.Forms.CheckState.Unchecked
                     End If
+                    Me.POP3Port.Text = Port(i)
                     If MailDelete(i) Then
                         Me.MailDeleteCheck.CheckState = System.Windows.Forms.CheckState.Checked
                     Else
@@ -254,7 +254,6 @@ Friend Class FRegist
                     Me.POP3Server.Text = Server(j)
                     Me.POP3Account.Text = Account(j)
                     Me.POP3PassWord.Text = Passwd(j)
-                    Me.POP3Port.Text = Port(j)
                     If SslCon(j) Then
                         Me.SSLCheck.CheckState = System.Windows.Forms.CheckState.Checked
                     Else
@@ -265,6 +264,7 @@ Friend Class FRegist
                     Else
                         Me.ApopCheck.CheckState = System.Windows.Forms.CheckState.Unchecked
                     End If
+                    Me.POP3Port.Text = Port(j)
                     If MailDelete(j) Then
                         Me.MailDeleteCheck.CheckState = System.Windows.Forms.CheckState.Checked
                     Else
@@ -326,9 +326,9 @@ Friend Class FRegist
 
     Private Sub Ok_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Ok_Button.Click
         Dim rintRet As Short
-        ' In change mode the rule keeps its own name, so the duplicate check is skipped; otherwise
-        ' it would match itself.
-        If intFRegistOpenMode <> 1 Then
+        ' In change mode a rule that keeps its own name skips the duplicate check, which would
+        ' match itself; a new name is checked against the others.
+        If intFRegistOpenMode <> 1 Or Setting_Name.Text <> TargetSetting Then
             rintRet = ChkSetting()
             If rintRet = 1 Then
                 Exit Sub
@@ -429,7 +429,7 @@ Friend Class FRegist
         Dim openFileDialog1 As OpenFileDialog = New OpenFileDialog() With {
             .Title = "サウンドファイル選択",
             .FileName = "",
-            .Filter = "すべてのファイル (*.*)|*.*wav|Wave サウンド(*.wav)|*.wav",
+            .Filter = "すべてのファイル (*.*)|*.*|Wave サウンド(*.wav)|*.wav",
             .FilterIndex = 2,
             .RestoreDirectory = True,
             .CheckFileExists = False,

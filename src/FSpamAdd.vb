@@ -40,7 +40,10 @@ Public Class FSpamAdd
                     System.Windows.Forms.MessageBoxButtons.OK, _
                     System.Windows.Forms.MessageBoxIcon.Information)
             Catch ex As Exception
-
+                System.Windows.Forms.MessageBox.Show("ブラックアドレスに追加できませんでした。", _
+                _AssemblyName, _
+                    System.Windows.Forms.MessageBoxButtons.OK, _
+                    System.Windows.Forms.MessageBoxIcon.Error)
             End Try
 
         ElseIf AddWhiteList.Checked = True Then
@@ -66,7 +69,10 @@ Public Class FSpamAdd
                     System.Windows.Forms.MessageBoxButtons.OK, _
                     System.Windows.Forms.MessageBoxIcon.Information)
             Catch ex As Exception
-
+                System.Windows.Forms.MessageBox.Show("ホワイトアドレスに追加できませんでした。", _
+                _AssemblyName, _
+                    System.Windows.Forms.MessageBoxButtons.OK, _
+                    System.Windows.Forms.MessageBoxIcon.Error)
             End Try
 
         ElseIf AddSpamKeyword.Checked = True Then
@@ -92,7 +98,10 @@ Public Class FSpamAdd
                     System.Windows.Forms.MessageBoxButtons.OK, _
                     System.Windows.Forms.MessageBoxIcon.Information)
             Catch ex As Exception
-
+                System.Windows.Forms.MessageBox.Show("スパム判定文字列に追加できませんでした。", _
+                _AssemblyName, _
+                    System.Windows.Forms.MessageBoxButtons.OK, _
+                    System.Windows.Forms.MessageBoxIcon.Error)
             End Try
 
         End If

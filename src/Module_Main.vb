@@ -346,15 +346,15 @@ Module Module_Main
 
     'ルールの修正
     Public Function Arrange_Change() As Short
-        ' The rule is found by SettingName, so this path cannot rename a rule. When no rule has
-        ' that name, num ends at RuleCount and the values go into the slot just past the list
-        ' without RuleCount growing.
+        ' The rule is found by the name it was opened with (TargetSetting), so a new name in the
+        ' form renames it. When no rule has that name, num ends at RuleCount and the values go
+        ' into the slot just past the list without RuleCount growing.
         Try
             Dim num As Short
             Dim MyForm As FRegist
 
             For num = 0 To RuleCount - 1
-                If FRegist.Setting_Name.Text = SettingName(num) Then
+                If TargetSetting = SettingName(num) Then
                     Exit For
                 End If
             Next
@@ -737,7 +737,7 @@ Module Module_Main
         ' lists. It requires strPOP3ServerName, POP3PortNum, blnSslReceive, strPop3Account,
         ' strPop3Password, MsgReceiveFlag and ArrangeNumber to be set beforehand. Early returns
         ' are 100 (connect failed), 101 (login refused), 102 (empty UIDL reply), 103 (UIDL/STAT
-        ' failure, or a refused DELE on SSL), 104 (-ERR during UIDL or TOP) and -1 (no new mail).
+        ' failure, or a refused DELE or LIST), 104 (-ERR during UIDL or TOP) and -1 (no new mail).
         ' A full run returns 0 and leaves the session open for SendRetrieve, SendDelete and
         ' SendQuit unless StopFlag closed it.
         Dim buffer As Byte() = Nothing
@@ -1075,6 +1075,8 @@ Module Module_Main
                         SendData("QUIT" & vbCrLf)
                         ReceiveData()
                         client.Close()
+                        retValue = 103
+                        Return retValue
                     End If
                 Else
                     'Header.Content-Type抽出
@@ -1110,7 +1112,8 @@ Module Module_Main
                         SendData("QUIT" & vbCrLf)
                         ReceiveData()
                         client.Close()
-                        Continue For
+                        retValue = 103
+                        Return retValue
                     End If
 
                     ' Columns 8 and 9 repeat the number and the size zero-padded (42 becomes
@@ -1399,7 +1402,7 @@ Module Module_Main
                     'Header.Subject抽出
                     strHeaderSubject = getHeaderSubject()
                 End If
-                ' On the SSL path a refused DELE ends the session and returns 103.
+                ' A refused DELE ends the session and returns 103, as on the plain path.
                 If Checking = True Then
                     'ブラックリップにあたった場合
                     msg = System.Text.Encoding.UTF8.GetBytes("DELE " & lngMailNo.ToString & vbCrLf)
@@ -1450,7 +1453,8 @@ Module Module_Main
                         rMsg = ReadMessage(_sslstream)
                         _sslstream.Close()
                         client.Close()
-                        Continue For
+                        retValue = 103
+                        Return retValue
                     End If
 
                     FMailDel.MailHeaderList.Items.Add(New ListViewItem(New String() {CStr(lngHeaderID), strHeaderFrom, strHeaderSubject, strHeaderDate, strHeaderType, CStr(msgSize),
@@ -1651,7 +1655,7 @@ Module Module_Main
                                 rScript = fHeader & text(0)
                             Else
                                 'text/htmlの部分を削除する
-                                text(1) = PartExtract(tmpStr(cnt), fBoundary, text(0).Length)
+                                text(1) = PartExtract(tmpStr(cnt), tmpBoundary, text(0).Length)
                                 If getContentType(text(1), text(1).ToLower) = "text/plain" Then
                                     rScript = fHeader & text(1)
                                 End If
@@ -1733,7 +1737,7 @@ Module Module_Main
                                 rScript = rcHeader & text(0)
                             Else
                                 'text/htmlの部分を削除する
-                                text(1) = PartExtract(s, tmpBoundary, text(0).Length)
+                                text(1) = PartExtract(rmsg, tmpBoundary, text(0).Length)
                                 If getContentType(text(1), text(1).ToLower) = "text/plain" Then
                                     rScript = rcHeader & text(1)
                                 End If
@@ -1748,7 +1752,7 @@ Module Module_Main
             If String.IsNullOrEmpty(rScript) = False Then
                 rScript = rScript.TrimEnd
                 If rScript.EndsWith(".") Then
-                    rScript = Replace(rScript, ".", "")
+                    rScript = rScript.Substring(0, rScript.Length - 1)
                 End If
 
                 ' Text beyond the length of tmpHeader is searched first for
@@ -2018,9 +2022,8 @@ ErrInstr:
     End Function
 
     ''' <summary>
-    ''' Reads one reply on the plain connection into _recMsg. An exception is swallowed here, so
-    ''' _recMsg keeps the previous reply. After a failed or timed-out read, the next
-    ''' StartsWith("+OK") test is therefore judged against the last answer received.
+    ''' Reads one reply on the plain connection into _recMsg. After a failed or timed-out read
+    ''' _recMsg is empty, so the next StartsWith("+OK") test fails.
     ''' </summary>
     Public Function ReceiveData() As Short
         Try
@@ -2061,6 +2064,7 @@ ErrInstr:
 
             _recMsg = msg
         Catch ex As Exception
+            _recMsg = ""
         End Try
     End Function
 
@@ -2325,7 +2329,7 @@ ErrInstr:
 
                 RecvBufText = System.Text.Encoding.UTF8.GetString(buffer)
                 cMailNo += 1
-            Loop While RecvBufText.IndexOf(vbCrLf & "." & vbCrLf) + 1 <= 0 AndAlso _stream.CanRead
+            Loop While RecvBufText.IndexOf(vbCrLf & "." & vbCrLf) + 1 <= 0 AndAlso _recMsg <> ""
 
             If _recMsg.StartsWith("-ERR") Then
                 SendData("QUIT" & vbCrLf)
@@ -2436,7 +2440,7 @@ ErrInstr:
                     ' and no charset check follows as it does on the plain path.
                     RecvBufText = System.Text.Encoding.Default.GetString(buffer)
                     cMailNo += 1
-                Loop While RecvBufText.IndexOf(vbCrLf & "." & vbCrLf) + 1 <= 0 AndAlso _stream.CanRead
+                Loop While RecvBufText.IndexOf(vbCrLf & "." & vbCrLf) + 1 <= 0 AndAlso _recMsg <> ""
 
                 If _recMsg.StartsWith("-ERR") Then
                     msg = System.Text.Encoding.UTF8.GetBytes("QUIT" & vbCrLf)
@@ -2477,9 +2481,8 @@ ErrInstr:
 
         '送信
         Try
-            ' Uses the open session. Returns 0 even when the server answers -ERR, in which case
-            ' the session is ended with QUIT. Returns 1 only when an exception is thrown, after
-            ' showing it.
+            ' Uses the open session. Returns 1 when the server answers -ERR, after ending the
+            ' session with QUIT, or when an exception is thrown, after showing it.
             If blnSslReceive = False Then
                 SendData("DELE " & TargetMailNo.ToString & vbCrLf)
                 ReceiveData()
@@ -2488,6 +2491,7 @@ ErrInstr:
                     SendData("QUIT" & vbCrLf)
                     ReceiveData()
                     client.Close()
+                    Return 1
                 End If
             Else
                 Dim msg As Byte() = System.Text.Encoding.UTF8.GetBytes("DELE " & TargetMailNo.ToString & vbCrLf)
@@ -2502,6 +2506,7 @@ ErrInstr:
                     _recMsg = ReadMessage(_sslstream)
                     _sslstream.Close()
                     client.Close()
+                    Return 1
                 End If
             End If
             SendDelete = 0
@@ -2529,6 +2534,7 @@ ErrInstr:
             If blnSslReceive = False Then
                 SendData("QUIT" & vbCrLf)
                 ReceiveData()
+                _stream.Close()
                 client.Close()
             Else
                 Dim msg As Byte() = System.Text.Encoding.UTF8.GetBytes("QUIT" & vbCrLf)
@@ -2791,7 +2797,7 @@ ErrInstr:
         'DataSetをクリア
         ds.Clear()
 
-        da = New OleDbDataAdapter("SELECT * FROM errorlog WHERE ", dbConnection)
+        da = New OleDbDataAdapter("SELECT * FROM errorlog", dbConnection)
         da.Fill(ds, "ErrorLog")
 
         Dim tmpFileName As String = strAppDataPath + "\errorlog" + Now.ToString("yyyyMMdd") + ".csv"
@@ -2899,6 +2905,7 @@ ErrInstr:
             retNum = CShort(myMaxNo)
         Catch ex As Exception
         End Try
+        dbConnection.Close()
 
         Return retNum
     End Function
@@ -3137,16 +3144,16 @@ ErrInstr:
                 Dim crlf As Integer
                 ' ePos is searched from Pos, which may sit on the leading CRLF. crlf is searched
                 ' from Pos + 2 so that it finds the end of this line rather than its start. The
-                ' type ends at ";" when one comes first. Example: CRLF + "Content-Type:
-                ' text/plain; charset=UTF-8" gives text/plain. Anything that cannot be parsed
-                ' gives text/plain.
+                ' type ends at ";" when one comes first on its line, else at the line end. Example:
+                ' CRLF + "Content-Type: text/plain; charset=UTF-8" gives text/plain. Anything that
+                ' cannot be parsed gives text/plain.
                 ePos = HeaderTxt.IndexOf(";"c, Pos) '終端部二つの区切り値の大小比較
                 crlf = HeaderTxt.IndexOf(vbCrLf, Pos + 2)
                 Pos = Pos + iPos
                 If ePos >= 0 And ePos < crlf Then
                     strContentType = HeaderTxt.Substring(Pos, ePos - Pos).Trim
                     Return strContentType
-                ElseIf ePos = -1 And crlf >= 0 Then '内容がない場合
+                ElseIf (ePos = -1 Or ePos > crlf) And crlf >= 0 Then '内容がない場合
                     strContentType = HeaderTxt.Substring(Pos, crlf - Pos).Trim
                     Return strContentType
                 ElseIf ePos >= 0 And crlf = -1 Then
@@ -3830,10 +3837,9 @@ ErrProc:
                         If subStr = tmpStr Or "_" & subStr = tmpStr _
                             Or Replace(subStr, "-", "_") = tmpStr Then
                             no = mailNo(i)
-                            ' The value starts after the separator. The length (line length -
-                            ' separator position - 2) leaves out one final character, the CR that
+                            ' The value starts after the separator and leaves out the CR that
                             ' analysisMailStr leaves on lines after the first.
-                            s = trmStr.Substring(colonPos + 1, mailText(i).Length - colonPos - 2)
+                            s = trmStr.Substring(colonPos + 1).TrimEnd(CChar(vbCr))
                             Select Case dbFileTypeFlag
                                 Case 0, 1, 20, 21, 30, 40
                                     If tmpType = 201 Or tmpType = 203 Then '' Memo型ならば添付処理を行う
@@ -3888,7 +3894,7 @@ ErrProc:
                             subStr = trmStr.Substring(1, colonPos - 1).TrimEnd
                             If subStr = tmpStr Then
                                 no = mailNo(i)
-                                s = trmStr.Substring(colonPos + 1, mailText(i).Length - colonPos - 2)
+                                s = trmStr.Substring(colonPos + 1).TrimEnd(CChar(vbCr))
                                 Select Case dbFileTypeFlag
                                     Case 0, 1, 20, 21, 30, 40
                                         If tmpType = 201 Or tmpType = 203 Then '' Memo型ならば添付処理を行う

@@ -35,6 +35,7 @@ Public Class DecodeTests
     <InlineData("Content-Type: text/plain; charset=UTF-8|Content-Transfer-Encoding: base64", "44GT44KT44Gr44Gh44Gv44CB5LiW55WM|", "こんにちは、世界", "44GT")>
     <InlineData("Content-Type: multipart/alternative; boundary=""alt""", "--alt|Content-Type: text/plain; charset=UTF-8|Content-Transfer-Encoding: 8bit||プレーン本文|--alt|Content-Type: text/html; charset=UTF-8||<p>HTML本文</p>|--alt--|", "プレーン本文", "HTML本文")>
     <InlineData("Content-Type: multipart/mixed;| boundary=""mix""", "--mix|Content-Type: text/plain; charset=ISO-2022-JP|Content-Transfer-Encoding: 7bit||\e$BK\J8$G$9\e(B|--mix|Content-Type: application/octet-stream; name=""a.bin""|Content-Disposition: attachment; filename=""a.bin""|Content-Transfer-Encoding: base64||QUJDREVGR0g=|--mix--|", "本文です", "QUJDREVGR0g=")>
+    <InlineData("Content-Type: multipart/mixed; boundary=""mix""", "--mix|Content-Type: text/plain; charset=UTF-8|Content-Transfer-Encoding: 8bit||プレーン本文|--mix|Content-Type: image/png|Content-Disposition: inline; filename=""a.png""|Content-Transfer-Encoding: base64||QUJDREVGR0g=|--mix--|", "プレーン本文", "ABCDEFGH")>
     Public Sub BodyIsDecoded(ByVal contentHeaders As String, ByVal body As String, ByVal expected As String, ByVal absent As String)
         Dim header As String = "From: a@example.jp|Subject: test|MIME-Version: 1.0|" & contentHeaders & "|"
         tmpHeader = Text("+OK|" & header & "|")

@@ -104,13 +104,14 @@ Public Class MailTests
                    ResetState()
                    ClearMaildir()
                    SaveRule(0, "rule")
-                   Deliver("taro@example.jp", "件名", "こんにちは。" & vbCrLf & "二行目です。")
+                   Deliver("taro@example.jp", "件名", "こんにちは。" & vbCrLf & "二行目です。" & vbCrLf & "See www.example.jp/a.html.")
                    Using answerer As New DialogAnswerer
                        MainForm.Show()
                        Fetch("rule")
                        MainForm.MailHeaderList.Items(0).Selected = True
                        MainForm.ToolStripButton2.PerformClick()
                        Assert.Contains("こんにちは。" & vbCrLf & "二行目です。", MainForm.txtHonbun.Text)
+                       Assert.Contains("See www.example.jp/a.html", MainForm.txtHonbun.Text)
                        MainForm.Close()
                    End Using
                End Sub)
@@ -193,6 +194,60 @@ Public Class MailTests
                        MainForm.Close()
                    End Using
                    Assert.Equal(11, MailCount())
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The scripted server's answers for two messages from sender: the command named by refused
+    ''' gets -ERR, RETR stops in the middle of the text, and any other command gets +OK.
+    ''' </summary>
+    Private Shared Function Answer(ByVal command As String, ByVal refused As String, ByVal sender As String) As String
+        If command.StartsWith(refused) Then Return "-ERR refused" & vbCrLf
+        Select Case command.Split(" "c)(0)
+            Case "STAT"
+                Return "+OK 2 200" & vbCrLf
+            Case "TOP"
+                Return "+OK" & vbCrLf & "From: " & sender & vbCrLf & vbCrLf & "." & vbCrLf
+            Case "RETR"
+                Return "+OK" & vbCrLf & "From: " & sender & vbCrLf & vbCrLf & "The first li"
+        End Select
+        Return "+OK 1 100" & vbCrLf
+    End Function
+
+    <Theory>
+    <InlineData("DELE", "black@spam.example")>
+    <InlineData("LIST", "white@example.jp")>
+    Public Sub RefusedCommandEndsTheHeaderFetch(ByVal refused As String, ByVal sender As String)
+        UI.Run(Sub()
+                   ResetState()
+                   SaveRule(0, "scripted", ScriptedPop3.Port)
+                   MailDelete(0) = "1"
+                   BlackList(0) = "black@spam.example"
+                   ClassRegistry.setRegistryValue()
+                   ScriptedPop3.Serve(Function(command) Answer(command, refused, sender))
+                   Using answerer As New DialogAnswerer
+                       MainForm.Show()
+                       Fetch("scripted")
+                       Assert.Empty(Rows)
+                       MainForm.Close()
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MessageCutOffByTheServerShowsWhatCame()
+        UI.Run(Sub()
+                   ResetState()
+                   SaveRule(0, "scripted", ScriptedPop3.Port)
+                   ScriptedPop3.Serve(Function(command) Answer(command, "none", "a@example.jp"))
+                   Using answerer As New DialogAnswerer
+                       MainForm.Show()
+                       Fetch("scripted")
+                       MainForm.MailHeaderList.Items(0).Selected = True
+                       MainForm.ToolStripButton2.PerformClick()
+                       Assert.Contains("The first li", MainForm.txtHonbun.Text)
+                       MainForm.Close()
+                   End Using
                End Sub)
     End Sub
 

@@ -44,15 +44,53 @@ Public Class RuleTests
                    Dim list As ConnectList = Global.BitDelete4.My.MyProject.Forms.ConnectList
                    Using answerer As New DialogAnswerer
                        list.Show()
+                       Dim renamed As ListViewItem = list.ListView1.Items.Cast(Of ListViewItem).Single(Function(item) item.Text = "second")
+                       renamed.Text = "renamed"
+                       renamed.Selected = True
+                       list.DeleteRuleButton.PerformClick()
+                       Assert.Equal({"first", "second", "third"}, SettingName.Take(3))
+                       renamed.Selected = False
                        list.ListView1.Items.Cast(Of ListViewItem).Single(Function(item) item.Text = "first").Selected = True
                        list.DeleteRuleButton.PerformClick()
-                       Assert.Equal({"選択した接続先設定を削除しますか?"}, answerer.Seen)
+                       Assert.Equal({"選択した接続先設定を削除しますか?", "削除する接続先設定をリストから選択してください。", "選択した接続先設定を削除しますか?"}, answerer.Seen)
                        list.Close()
                    End Using
                    Array.Clear(SettingName, 0, SettingName.Length)
                    ClassRegistry.getRegistryValue()
                    Assert.Equal({"second", "third", ""}, SettingName.Take(3))
                    Assert.Equal({2, 3, 0}, RuleID.Take(3).Select(Function(id) CInt(id)))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RuleChangedInDialogKeepsItsPortAndTakesNoOtherName()
+        UI.Run(Sub()
+                   ResetState()
+                   SaveRule(0, "ssl", "1995")
+                   SslCon(0) = "1"
+                   SaveRule(1, "other")
+                   RuleCount = 2
+                   TargetSetting = "ssl"
+                   Using answerer As New DialogAnswerer
+                       For Each mode As Short In {2, 1}
+                           intFRegistOpenMode = mode
+                           Dim dialog As FRegist = Global.BitDelete4.My.MyProject.Forms.FRegist
+                           dialog.Show()
+                           Assert.Equal("1995", dialog.POP3Port.Text)
+                           If mode = 1 Then
+                               dialog.Setting_Name.Text = "other"
+                               dialog.Ok_Button.PerformClick()
+                               Assert.Equal({"同じ接続設定名が既にあります。別の設定名に変更してください。"}, answerer.Seen)
+                               dialog.Setting_Name.Text = "renamed"
+                               dialog.Ok_Button.PerformClick()
+                           End If
+                           dialog.Close()
+                       Next
+                   End Using
+                   Array.Clear(SettingName, 0, SettingName.Length)
+                   ClassRegistry.getRegistryValue()
+                   Assert.Equal({"renamed", "other", ""}, SettingName.Take(3))
+                   Assert.Equal({"1995", "1"}, {Port(0), SslCon(0)})
                End Sub)
     End Sub
 

@@ -12,8 +12,13 @@ Public Class StartTests
                    SaveRule(0, "enabled rule")
                    SaveRule(1, "disabled rule", enabled:="0")
                    ClassRegistry.setWindowPos("0,30,40,900,600")
+                   Dim earlierVersion As String = Environment.GetFolderPath(Environment.SpecialFolder.UserProfile) & "/AppData/Local/VisualStore/Program Files/BitDelete4"
+                   IO.Directory.CreateDirectory(earlierVersion)
+                   IO.File.WriteAllText(earlierVersion & "/bdReg.nbs", "earlier version")
+                   IO.File.Delete(regFileName)
                    Using answerer As New DialogAnswerer
                        MainForm.Show()
+                       Assert.Equal("earlier version", IO.File.ReadAllText(regFileName))
                        Assert.Equal({"enabled rule"}, MainForm.SelectRule.Items.Cast(Of String))
                        Assert.Equal(New Drawing.Rectangle(30, 40, 900, 600), MainForm.Bounds)
                        Assert.Equal({"DialogLicensing"}, answerer.Seen)

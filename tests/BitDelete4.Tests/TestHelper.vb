@@ -103,3 +103,33 @@ Friend Class DialogAnswerer
         Clock.Dispose()
     End Sub
 End Class
+
+''' <summary>
+''' A POP3 server of one session on 127.0.0.1, for the failures dovecot does not give: it greets,
+''' sends for each command line the reply that answer gives, and ends the session when the client
+''' does or after a reply that stops in the middle of a line.
+''' </summary>
+Friend Class ScriptedPop3
+    Public Const Port As String = "1112"
+
+    Public Shared Sub Serve(ByVal answer As Func(Of String, String))
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, CInt(Port))
+        listener.Server.SetSocketOption(Net.Sockets.SocketOptionLevel.Socket, Net.Sockets.SocketOptionName.ReuseAddress, True)
+        listener.Start()
+        Dim session As New Threading.Thread(Sub()
+                                                Using client As Net.Sockets.TcpClient = listener.AcceptTcpClient(), reader As New IO.StreamReader(client.GetStream)
+                                                    listener.Stop()
+                                                    Dim reply As String = "+OK ready" & vbCrLf
+                                                    Dim command As String = ""
+                                                    Do While command IsNot Nothing
+                                                        Dim bytes As Byte() = Text.Encoding.ASCII.GetBytes(reply)
+                                                        client.GetStream.Write(bytes, 0, bytes.Length)
+                                                        If Not reply.EndsWith(vbCrLf) Then Exit Do
+                                                        command = reader.ReadLine()
+                                                        If command IsNot Nothing Then reply = answer(command)
+                                                    Loop
+                                                End Using
+                                            End Sub) With {.IsBackground = True}
+        session.Start()
+    End Sub
+End Class
