@@ -19,7 +19,7 @@ Partial Class FMailDel
     Public WithEvents SelectPassword As System.Windows.Forms.TextBox
     Public WithEvents SelectAPOP As System.Windows.Forms.TextBox
     Public WithEvents SelectAccount As System.Windows.Forms.TextBox
-    Public WithEvents c As System.Windows.Forms.TextBox
+    Public WithEvents SelectPOP3Server As System.Windows.Forms.TextBox
     Public WithEvents _MailHeaderList_ColumnHeader_1 As System.Windows.Forms.ColumnHeader
     Public WithEvents _MailHeaderList_ColumnHeader_2 As System.Windows.Forms.ColumnHeader
     Public WithEvents _MailHeaderList_ColumnHeader_3 As System.Windows.Forms.ColumnHeader
@@ -59,7 +59,7 @@ Partial Class FMailDel
         Me.SelectPassword = New System.Windows.Forms.TextBox
         Me.SelectAPOP = New System.Windows.Forms.TextBox
         Me.SelectAccount = New System.Windows.Forms.TextBox
-        Me.c = New System.Windows.Forms.TextBox
+        Me.SelectPOP3Server = New System.Windows.Forms.TextBox
         Me.MailHeaderList = New System.Windows.Forms.ListView
         Me._MailHeaderList_ColumnHeader_1 = CType(New System.Windows.Forms.ColumnHeader, System.Windows.Forms.ColumnHeader)
         Me._MailHeaderList_ColumnHeader_2 = CType(New System.Windows.Forms.ColumnHeader, System.Windows.Forms.ColumnHeader)
@@ -87,7 +87,7 @@ Partial Class FMailDel
         Me.mnuConnectStart = New System.Windows.Forms.ToolStripMenuItem
         Me.mnuStop = New System.Windows.Forms.ToolStripMenuItem
         Me.mnuEstablish = New System.Windows.Forms.ToolStripMenuItem
-        Me.ｍnuConnect = New System.Windows.Forms.ToolStripMenuItem
+        Me.mnuConnectList = New System.Windows.Forms.ToolStripMenuItem
         Me.mnuAddSpam = New System.Windows.Forms.ToolStripMenuItem
         Me.mnuReg = New System.Windows.Forms.ToolStripMenuItem
         Me.mnuRegUser = New System.Windows.Forms.ToolStripMenuItem
@@ -97,7 +97,7 @@ Partial Class FMailDel
         Me.mnuVersion = New System.Windows.Forms.ToolStripMenuItem
         Me.mnuHelp = New System.Windows.Forms.ToolStripMenuItem
         Me.mnuSupport = New System.Windows.Forms.ToolStripMenuItem
-        Me.nmuHome = New System.Windows.Forms.ToolStripMenuItem
+        Me.mnuHome = New System.Windows.Forms.ToolStripMenuItem
         Me.ToolStrip1 = New System.Windows.Forms.ToolStrip
         Me.ToolStripLabel1 = New System.Windows.Forms.ToolStripLabel
         Me.SelectRule = New System.Windows.Forms.ToolStripComboBox
@@ -181,22 +181,22 @@ Partial Class FMailDel
         Me.SelectAccount.TabIndex = 12
         Me.SelectAccount.TabStop = False
         '
-        'c
+        'SelectPOP3Server
         '
-        Me.c.AcceptsReturn = True
-        Me.c.BackColor = System.Drawing.SystemColors.Control
-        Me.c.Cursor = System.Windows.Forms.Cursors.IBeam
-        Me.c.Font = New System.Drawing.Font("Meiryo UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.c.ForeColor = System.Drawing.SystemColors.WindowText
-        Me.c.ImeMode = System.Windows.Forms.ImeMode.Disable
-        Me.c.Location = New System.Drawing.Point(768, 448)
-        Me.c.MaxLength = 0
-        Me.c.Name = "c"
-        Me.c.ReadOnly = True
-        Me.c.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.c.Size = New System.Drawing.Size(161, 23)
-        Me.c.TabIndex = 11
-        Me.c.TabStop = False
+        Me.SelectPOP3Server.AcceptsReturn = True
+        Me.SelectPOP3Server.BackColor = System.Drawing.SystemColors.Control
+        Me.SelectPOP3Server.Cursor = System.Windows.Forms.Cursors.IBeam
+        Me.SelectPOP3Server.Font = New System.Drawing.Font("Meiryo UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.SelectPOP3Server.ForeColor = System.Drawing.SystemColors.WindowText
+        Me.SelectPOP3Server.ImeMode = System.Windows.Forms.ImeMode.Disable
+        Me.SelectPOP3Server.Location = New System.Drawing.Point(768, 448)
+        Me.SelectPOP3Server.MaxLength = 0
+        Me.SelectPOP3Server.Name = "SelectPOP3Server"
+        Me.SelectPOP3Server.ReadOnly = True
+        Me.SelectPOP3Server.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.SelectPOP3Server.Size = New System.Drawing.Size(161, 23)
+        Me.SelectPOP3Server.TabIndex = 11
+        Me.SelectPOP3Server.TabStop = False
         '
         'MailHeaderList
         '
@@ -418,16 +418,16 @@ Partial Class FMailDel
         '
         'mnuEstablish
         '
-        Me.mnuEstablish.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ｍnuConnect, Me.mnuAddSpam})
+        Me.mnuEstablish.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuConnectList, Me.mnuAddSpam})
         Me.mnuEstablish.Name = "mnuEstablish"
         Me.mnuEstablish.Size = New System.Drawing.Size(61, 22)
         Me.mnuEstablish.Text = "設定(&E)"
         '
-        'ｍnuConnect
+        'mnuConnectList
         '
-        Me.ｍnuConnect.Name = "ｍnuConnect"
-        Me.ｍnuConnect.Size = New System.Drawing.Size(202, 22)
-        Me.ｍnuConnect.Text = "接続先設定(&A)"
+        Me.mnuConnectList.Name = "mnuConnectList"
+        Me.mnuConnectList.Size = New System.Drawing.Size(202, 22)
+        Me.mnuConnectList.Text = "接続先設定(&A)"
         '
         'mnuAddSpam
         '
@@ -462,7 +462,7 @@ Partial Class FMailDel
         '
         'mnuOther
         '
-        Me.mnuOther.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuVersion, Me.mnuHelp, Me.mnuSupport, Me.nmuHome})
+        Me.mnuOther.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuVersion, Me.mnuHelp, Me.mnuSupport, Me.mnuHome})
         Me.mnuOther.Name = "mnuOther"
         Me.mnuOther.Size = New System.Drawing.Size(75, 22)
         Me.mnuOther.Text = "その他(&O)"
@@ -485,11 +485,11 @@ Partial Class FMailDel
         Me.mnuSupport.Size = New System.Drawing.Size(230, 22)
         Me.mnuSupport.Text = "サポートフォーム(&S)"
         '
-        'nmuHome
+        'mnuHome
         '
-        Me.nmuHome.Name = "nmuHome"
-        Me.nmuHome.Size = New System.Drawing.Size(230, 22)
-        Me.nmuHome.Text = "dalteno株式会社(&W)"
+        Me.mnuHome.Name = "mnuHome"
+        Me.mnuHome.Size = New System.Drawing.Size(230, 22)
+        Me.mnuHome.Text = "dalteno株式会社(&W)"
         '
         'ToolStrip1
         '
@@ -647,7 +647,7 @@ Partial Class FMailDel
         Me.Controls.Add(Me.SelectPassword)
         Me.Controls.Add(Me.SelectAPOP)
         Me.Controls.Add(Me.SelectAccount)
-        Me.Controls.Add(Me.c)
+        Me.Controls.Add(Me.SelectPOP3Server)
         Me.Controls.Add(Me.MailHeaderList)
         Me.Controls.Add(Me.txtHonbun)
         Me.Controls.Add(Me.POP3Port_Label)
@@ -693,11 +693,11 @@ Partial Class FMailDel
     Friend WithEvents mnuVersion As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuHelp As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuSupport As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents nmuHome As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHome As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuRegUser As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuRegKey As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuRegClear As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ｍnuConnect As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuConnectList As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents mnuConnect As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripButton5 As System.Windows.Forms.ToolStripButton
     Friend WithEvents mnuAddSpam As System.Windows.Forms.ToolStripMenuItem

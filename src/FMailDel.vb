@@ -136,7 +136,7 @@ Partial Friend Class FMailDel
         End If
 
         buffer = ""
-        strPOP3ServerName = Me.c.Text
+        strPOP3ServerName = Me.SelectPOP3Server.Text
         strPop3Account = Me.SelectAccount.Text
         ' SelectPOPSSL must hold a Boolean string such as "True" or "False". CBool throws on an
         ' empty string, and the box is only filled by SelectRule_SelectedIndexChanged.
@@ -457,7 +457,7 @@ Partial Friend Class FMailDel
         SelectRule.SelectedIndex = -1
         txtHonbun.Text = "" '初期化
 
-        Me.c.Text = ""
+        Me.SelectPOP3Server.Text = ""
         Me.SelectAccount.Text = ""
         Me.SelectPassword.Text = ""
         Me.SelectPOP3Port.Text = "" 'Ver4.9.0.0-14
@@ -576,7 +576,7 @@ Partial Friend Class FMailDel
             posY = i
             margin = 30
             lblInfo.Location = New Point(posX, posY + 20)
-            c.Location = New Point(width, posY + margin + 20)
+            SelectPOP3Server.Location = New Point(width, posY + margin + 20)
             POP3Server_Label.Location = New Point(posX, posY + margin + 20)
             SelectAccount.Location = New Point(width, posY + (margin * 2) + 20)
             AccountLabel.Location = New Point(posX, posY + (margin * 2) + 20)
@@ -707,7 +707,7 @@ Partial Friend Class FMailDel
         Next
         SelectID.Text = CStr(RuleID(lngCnt))
         SettingName(lngCnt) = SelectRule.Text
-        c.Text = Server(lngCnt)
+        SelectPOP3Server.Text = Server(lngCnt)
         SelectAccount.Text = Account(lngCnt)
         SelectPassword.Text = Passwd(lngCnt)
         ' A blank stored port is shown as 110, the same default setMailHeaderList applies.
@@ -739,7 +739,7 @@ Partial Friend Class FMailDel
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub nmuHome_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nmuHome.Click
+    Private Sub mnuHome_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHome.Click
         Try
             System.Diagnostics.Process.Start("http://www.vendor.example/")
         Catch ex As Exception
@@ -782,7 +782,7 @@ Partial Friend Class FMailDel
         End Try
 
     End Sub
-    Private Sub ｍnuConnect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ｍnuConnect.Click
+    Private Sub mnuConnectList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuConnectList.Click
         ConnectList.ShowDialog()
     End Sub
     Private Sub MailHeaderList_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MailHeaderList.MouseDoubleClick
