@@ -127,7 +127,7 @@ Friend Class ConnectList
             ListView1.View = System.Windows.Forms.View.Details
 
             '登録済み設定数を取得する
-            For i = 0 To 29
+            For i = 0 To ARRANGE_MAX
                 ' The rule count is the index of the first empty name among the 30 slots. If none
                 ' of them is empty, RuleCount keeps its earlier value.
                 If String.IsNullOrEmpty(SettingName(i)) = True Then

@@ -127,7 +127,7 @@ Partial Friend Class FMailDel
         Else
             ' SettingName has 30 slots (0–29). If no slot matches, ArrangeNumber keeps its earlier
             ' value, and the sound lookup below uses that value.
-            For lngCnt1 = 0 To 29
+            For lngCnt1 = 0 To ARRANGE_MAX
                 If SelectRule.Text = SettingName(lngCnt1) Then
                     ArrangeNumber = lngCnt1
                     Exit For
@@ -473,7 +473,7 @@ Partial Friend Class FMailDel
             ' The list ends at the first empty name, and only entries whose Validity is 1 are
             ' added. Combo indices therefore need not match SettingName indices, which is why the
             ' rule is found by name.
-            For sFlag = 0 To 29 ' Version4.0.0.3-09
+            For sFlag = 0 To ARRANGE_MAX ' Version4.0.0.3-09
                 If String.IsNullOrEmpty(SettingName(sFlag)) Then Exit For
                 'データが存在するか検査します
                 If CDbl(Validity(sFlag)) = 1 Then
@@ -618,10 +618,7 @@ Partial Friend Class FMailDel
         End With
     End Sub
     Private Sub MailHeaderList_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles MailHeaderList.KeyUp
-        Dim KeyCode As Short = eventArgs.KeyCode
-        Dim Shift As Short = eventArgs.KeyData \ &H10000
-        ' 46 is Keys.Delete.
-        If KeyCode = 46 Then
+        If eventArgs.KeyCode = Keys.Delete Then
             DeleteMail()
         End If
     End Sub
@@ -699,7 +696,7 @@ Partial Friend Class FMailDel
     Private Sub SelectRule_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SelectRule.SelectedIndexChanged
         Dim lngCnt As Short
         ToolStripButton1.Enabled = True 'Version4.7.0.0 -16 追記
-        For lngCnt = 0 To 29
+        For lngCnt = 0 To ARRANGE_MAX
             ' This lookup needs the chosen text to be present in SettingName.
             If SettingName(lngCnt) = SelectRule.Text Then
                 Exit For

@@ -300,10 +300,10 @@ Friend Class FRegist
             Me.POP3Account.Text = ""
             Me.POP3PassWord.Text = ""
             Me.POP3Port.Text = "110"
-            Me.SSLCheck.CheckState = 0
-            Me.ApopCheck.CheckState = 0
-            Me.MailDeleteCheck.CheckState = 0
-            Me.NewMsgOnlyCheck.CheckState = 0
+            Me.SSLCheck.CheckState = System.Windows.Forms.CheckState.Unchecked
+            Me.ApopCheck.CheckState = System.Windows.Forms.CheckState.Unchecked
+            Me.MailDeleteCheck.CheckState = System.Windows.Forms.CheckState.Unchecked
+            Me.NewMsgOnlyCheck.CheckState = System.Windows.Forms.CheckState.Unchecked
         Catch ex As Exception
         End Try
     End Sub
@@ -312,7 +312,7 @@ Friend Class FRegist
         If MailDeleteCheck.CheckState = System.Windows.Forms.CheckState.Unchecked Then
             ' Deleting removes mail from the server after receipt, so the user must confirm before
             ' the box is set.
-            If MessageBox.Show("削除設定にチェックすると受信後、電子メールが削除されます。" & Chr(13) & "削除設定を行いますが、テストで正常に読み込めることを確認しましたか？", _AssemblyName, MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.OK Then
+            If MessageBox.Show("削除設定にチェックすると受信後、電子メールが削除されます。" & vbCr & "削除設定を行いますが、テストで正常に読み込めることを確認しましたか？", _AssemblyName, MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.OK Then
                 MailDeleteCheck.CheckState = System.Windows.Forms.CheckState.Checked
             Else
                 MailDeleteCheck.CheckState = System.Windows.Forms.CheckState.Unchecked

@@ -11,7 +11,7 @@ Public Class FSpamAdd
         Dim SelectRuleName As String = FMailDel.SelectRule.Text
 
         '***** 選択中の環境の番号を割り出す *****
-        For CnameNo = 0 To 29
+        For CnameNo = 0 To ARRANGE_MAX
             If SelectRuleName = SettingName(CnameNo) Then
                 Exit For
             End If

@@ -3363,10 +3363,10 @@ ErrInstr:
                 If tmpHeader.Substring(p1(i) + 2, 1) = " " Then
                     p1(i + 1) = tmpHeader.IndexOf(vbCrLf, p1(i) + 3)
                     strTemp(i + 1) = tmpHeader.Substring(p1(i) + 2, p1(i + 1) - p1(i)).Trim
-                ElseIf tmpHeader.Substring(p1(i) + 2, 1) = Chr(9) Then
+                ElseIf tmpHeader.Substring(p1(i) + 2, 1) = vbTab Then
                     p1(i + 1) = tmpHeader.IndexOf(vbCrLf, p1(i) + 3)
                     strTemp(i + 1) = tmpHeader.Substring(p1(i) + 2, p1(i + 1) - p1(i)).Trim
-                    strTemp(i + 1) = strTemp(i + 1).Replace(Chr(9), "")
+                    strTemp(i + 1) = strTemp(i + 1).Replace(vbTab, "")
                 Else
                     Exit For
                 End If
@@ -3376,7 +3376,7 @@ ErrInstr:
         Next
 
         tmpText = tmpText.Replace("""", "")
-        namesBuffer = tmpText.Trim().Replace(Chr(0), "")
+        namesBuffer = tmpText.Trim().Replace(vbNullChar, "")
         Return namesBuffer
     End Function
 
@@ -3590,10 +3590,10 @@ ErrInstr:
                 If tmpHeader.Substring(p1(i) + 2, 1) = Chr(32) Then
                     p1(i + 1) = tmpHeader.IndexOf(vbCrLf, p1(i) + 3)
                     tmpTemp(i + 1) = tmpHeader.Substring(p1(i) + 2, p1(i + 1) - p1(i)).Trim
-                ElseIf tmpHeader.Substring(p1(i) + 2, 1) = Chr(9) Then
+                ElseIf tmpHeader.Substring(p1(i) + 2, 1) = vbTab Then
                     p1(i + 1) = tmpHeader.IndexOf(vbCrLf, p1(i) + 3)
                     tmpTemp(i + 1) = tmpHeader.Substring(p1(i) + 2, p1(i + 1) - p1(i)).Trim
-                    tmpTemp(i + 1) = tmpTemp(i + 1).Replace(Chr(9), "")
+                    tmpTemp(i + 1) = tmpTemp(i + 1).Replace(vbTab, "")
                 Else
                     Exit For
                 End If
