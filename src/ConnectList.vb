@@ -159,9 +159,6 @@ Friend Class ConnectList
 
         '一覧を表示する
         Dim r As String() '要素数の異なるレコードを追加するための配列
-        Dim rsetname As String
-        Dim rsvrname As String
-        Dim racname As String
         Dim rvalidity As String
 
         Dim i As Short
@@ -172,16 +169,13 @@ Friend Class ConnectList
             If String.IsNullOrEmpty(SettingName(i)) = True Then
                 Exit For
             End If
-            rsetname = SettingName(i)
-            rsvrname = Server(i)
-            racname = Account(i)
             rvalidity = "有効"
             If Validity(i) = 1 Then
                 rvalidity = "有効"
             Else
                 rvalidity = "無効"
             End If
-            r = New String() {rsetname, rsvrname, racname, rvalidity}
+            r = New String() {SettingName(i), Server(i), Account(i), rvalidity}
             ListView1.Items.Add(New ListViewItem(r))
 
         Next

@@ -123,7 +123,7 @@ Friend Class FRegist
         End Try
     End Function
 
-    Private Sub default_Renamed_MouseDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles ValidityCheck.MouseDown
+    Private Sub ValidityCheck_MouseDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles ValidityCheck.MouseDown
         Dim Shift As Int16 = eventArgs.Button \ &H100000
         Dim Ctrl As Int16 = System.Windows.Forms.Control.ModifierKeys \ &H10000
         Dim x As Single = VB6.PixelsToTwipsX(eventArgs.X)
@@ -150,13 +150,10 @@ Friend Class FRegist
         ConnectList.ListView1.Items.Clear()
         Dim ItemH, i As Short
         Dim str() As String
-        Dim str1, strDestination, strXAttachedFileMaxSize, StrValidity As String
+        Dim StrValidity As String
         For i = 0 To RuleCount - 1
             ' The arrays may hold fewer rules than RuleCount. The first empty name ends the list.
             If String.IsNullOrEmpty(SettingName(i)) Then Exit For
-            str1 = SettingName(i)
-            strDestination = Server(i)
-            strXAttachedFileMaxSize = Account(i)
             StrValidity = "有効"
             ' Only the value 1 counts as enabled; any other value shows 無効.
             If Validity(i) = 1 Then
@@ -164,7 +161,7 @@ Friend Class FRegist
             Else
                 StrValidity = "無効"
             End If
-            str = {str1, strDestination, strXAttachedFileMaxSize, StrValidity}
+            str = {SettingName(i), Server(i), Account(i), StrValidity}
             ConnectList.ListView1.Items.Add(New ListViewItem(str))
         Next i
         ItemH = ConnectList.ListView1.Items.Count

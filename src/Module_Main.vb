@@ -394,28 +394,22 @@ Module Module_Main
         ConnectList.ListView1.Items.Clear()
 
         'OK、NGに関わらずListViewに追記
-        Dim i As Object
-        Dim Abuf As String
-        Dim Bbuf As String
-        Dim CBuf As String
-        Dim DBuf As String
+        Dim i As Short
+        Dim StrValidity As String
         Dim bufList() As String
         ' Rebuilds the list from slots 0 to RuleCount - 1 and stops at the first empty name.
         ' Validity "1" shows as enabled and any other value as disabled. Slots below RuleCount
         ' must not be Nothing, because .Length is read without a check.
         For i = 0 To RuleCount - 1
             If SettingName(i).Length > 0 Then
-                Abuf = SettingName(i)
-                Bbuf = Server(i)
-                CBuf = Account(i)
-                DBuf = "有効"
+                StrValidity = "有効"
                 Select Case Validity(i)
                     Case 1
-                        DBuf = "有効"
+                        StrValidity = "有効"
                     Case Else
-                        DBuf = "無効"
+                        StrValidity = "無効"
                 End Select
-                bufList = New String() {Abuf, Bbuf, CBuf, DBuf}
+                bufList = New String() {SettingName(i), Server(i), Account(i), StrValidity}
                 ConnectList.ListView1.Items.Add(New ListViewItem(bufList))
             Else
                 ' Spaceが現れた段階で処理終了
