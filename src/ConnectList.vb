@@ -202,8 +202,6 @@ Friend Class ConnectList
 
         'メールフィルター対象選択リストボックスに設定名を追加する
         Dim j As Short
-        Dim k As Short
-        Dim addSettingName As String
 
         ' Only enabled settings are offered in the main window's filter list, and it is rebuilt
         ' from scratch on every close.
@@ -214,8 +212,7 @@ Friend Class ConnectList
                 Exit For
             End If
             If Validity(j) = 1 Then
-                addSettingName = SettingName(j)
-                FMailDel.SelectRule.Items.Add(addSettingName)
+                FMailDel.SelectRule.Items.Add(SettingName(j))
             End If
         Next
 

@@ -426,15 +426,9 @@ Partial Friend Class FMailDel
             Next
         Catch ex As Exception
         End Try
-        Const DELIMITER = ","
-        Dim position() As String = Split(ClassRegistry.getWindowPos(), DELIMITER)
         Try
-            Dim sDelimitor As String
-            Dim sInput As String
             Dim asWork() As String
-            sDelimitor = ","
-            sInput = ClassRegistry.getWindowPos()
-            asWork = Split(sInput, sDelimitor, -1, CompareMethod.Text)
+            asWork = Split(ClassRegistry.getWindowPos(), ",", -1, CompareMethod.Text)
             If CDbl(asWork(0)) = FormWindowState.Maximized Then
                 Me.WindowState = FormWindowState.Maximized
             ElseIf CDbl(asWork(0)) = FormWindowState.Minimized Then
@@ -469,7 +463,6 @@ Partial Friend Class FMailDel
         con = New System.Data.OleDb.OleDbConnection()
         Try
             SelectRule.Items.Clear()
-            Dim disp As String
             ' The list ends at the first empty name, and only entries whose Validity is 1 are
             ' added. Combo indices therefore need not match SettingName indices, which is why the
             ' rule is found by name.
@@ -477,8 +470,7 @@ Partial Friend Class FMailDel
                 If String.IsNullOrEmpty(SettingName(sFlag)) Then Exit For
                 'データが存在するか検査します
                 If CDbl(Validity(sFlag)) = 1 Then
-                    disp = SettingName(sFlag)
-                    SelectRule.Items.Add(disp)
+                    SelectRule.Items.Add(SettingName(sFlag))
                 End If
             Next
             ToolStripButton3.Enabled = False
@@ -499,7 +491,7 @@ Partial Friend Class FMailDel
     Private Sub setMailHeaderListCol()
 
         Dim icol As Integer
-        icol = CInt(Me.ClientSize.Width)
+        icol = Me.ClientSize.Width
         With Me.MailHeaderList
             .Width = icol
             .Columns(0).Text = "ID"
@@ -531,14 +523,8 @@ Partial Friend Class FMailDel
 
     End Sub
     Private Sub FMailDel_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        Dim Cancel As Boolean = eventArgs.Cancel
-        Dim UnloadMode As System.Windows.Forms.CloseReason = eventArgs.CloseReason
-        Dim Retdata As Short
-
         '閉じられる時に接続を終了
-        Retdata = SendQuit()
-
-        eventArgs.Cancel = Cancel
+        SendQuit()
 
     End Sub
     Private Sub FMailDel_Resize(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Resize

@@ -426,18 +426,16 @@ Module Module_Main
         ' through ACE (Excel 12.0, first row taken as column names). 20 is SQL Server with Windows
         ' authentication and 21 SQL Server with a login. 30 is Oracle, and 40 and 50 an ODBC DSN
         ' named by ServerName. Any other value returns "".
-        Dim retVal As String
-
         Dim connectionString As String = ""
         Select Case dbFileTypeFlag
             Case 0
-                connectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Trim(tableFileName.ToString) + ";Jet OLEDB:Database Password=" + dbPassword + ";"
+                connectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Trim(tableFileName) + ";Jet OLEDB:Database Password=" + dbPassword + ";"
             Case 1
-                connectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" + Trim(tableFileName.ToString) + ";Jet OLEDB:Database Password=" + dbPassword + ";"
+                connectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" + Trim(tableFileName) + ";Jet OLEDB:Database Password=" + dbPassword + ";"
             Case 10
-                connectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Trim(tableFileName.ToString) + ";;Extended Properties=Excel 8.0;"
+                connectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Trim(tableFileName) + ";;Extended Properties=Excel 8.0;"
             Case 11
-                connectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" + Trim(tableFileName.ToString) + ";Extended Properties=""Excel 12.0;HDR=YES"";"
+                connectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" + Trim(tableFileName) + ";Extended Properties=""Excel 12.0;HDR=YES"";"
             Case 20
                 connectionString = "Provider=SQLOLEDB;Server=" + Trim(ServerName) + ";Database=" + Trim(DatabaseName) + ";Persist Security Info=FALSE;Integrated Security=SSPI"
             Case 21
@@ -449,8 +447,7 @@ Module Module_Main
             Case 50
                 connectionString = "dsn=" + Trim(ServerName) + ";UID=" + dbUserID + ";PWD=" + dbPassword + ";"
         End Select
-        retVal = connectionString
-        Return retVal
+        Return connectionString
     End Function
 
     'レジストリデータベース接続
@@ -465,26 +462,18 @@ Module Module_Main
     'ログデータベース接続文字列
     Public Function setLogConnectionString() As String
         ' The error log opens with Jet 4.0 and no password; the event log below does the same.
-        Dim retVal As String
-        Dim connectionString As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + logFileName.Trim
-        retVal = connectionString
-        Return retVal
+        Return "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + logFileName.Trim
     End Function
 
     'イベントログ接続文字列
     Public Function setEVLogConnectionString() As String
-        Dim retVal As String
-        Dim connectionString As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + eventLogFileName.Trim
-        retVal = connectionString
-        Return retVal
+        Return "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + eventLogFileName.Trim
     End Function
 
     'データベース接続列構成（別ファイルパス）
     Public Function setConnString(ByRef strFile As String, ByRef strSrv As String, ByRef strDb As String, ByRef strUsr As String, ByRef strPass As String) As String
         ' Same provider table as setConnectionString, but with the values passed in. Only the DSN
         ' cases trim the server name; the ByRef arguments are not modified.
-        Dim retVal As String
-
         Dim connectionString As String = ""
         Select Case dbFileTypeFlag
             Case 0
@@ -506,8 +495,7 @@ Module Module_Main
             Case 50
                 connectionString = "DSN=" + Trim(strSrv) + ";UID=" + strUsr + ";PWD=" + strPass + ";"
         End Select
-        retVal = connectionString
-        Return retVal
+        Return connectionString
     End Function
 
     '20150220
@@ -657,10 +645,8 @@ Module Module_Main
                     _stream = client.GetStream()
                     ' SSL ストリームを作成する
                     _sslstream = New System.Net.Security.SslStream(_stream, False, AddressOf ValidateServerCertificate, Nothing)
-                    'the Certificate Validation
-                    Dim targetHost As String = strPOP3ServerName
                     ' SSL/TLS 通信をおこなう(SSLで良い場合目的のサーバー名のみで可 System.Authentication.SslProtocols.Auto)
-                    _sslstream.AuthenticateAsClient(targetHost)
+                    _sslstream.AuthenticateAsClient(strPOP3ServerName)
 
                 Else
                     MessageBox.Show("ポート番号を確認してください。",
@@ -737,7 +723,6 @@ Module Module_Main
         Dim buffer As Byte() = Nothing
 
         Dim valueStr As String
-        Dim retValue As Short
         Dim fileid As Integer
         Dim cMailNo As Integer
         Dim stopNo As Long
@@ -761,8 +746,7 @@ Module Module_Main
                 client.Connect(strPOP3ServerName, POP3PortNum)
                 _stream = client.GetStream()
             Catch ex As Exception
-                retValue = 100
-                Return retValue
+                Return 100
             End Try
             ReceiveData()
             If Apop = 0 Then
@@ -777,15 +761,13 @@ Module Module_Main
                         ReceiveData()
                         MessageBox.Show("パスワードを確認してください。")
                         client.Close()
-                        retValue = 101
-                        Return retValue
+                        Return 101
                     End If
                 Else
                     SendData("QUIT" & vbCrLf)
                     ReceiveData()
                     client.Close()
-                    retValue = 101
-                    Return retValue
+                    Return 101
                 End If
             Else
                 valueStr = _recMsg.Substring(_recMsg.IndexOf("<"), _recMsg.IndexOf(">") - _recMsg.IndexOf("<") + 1)
@@ -811,8 +793,7 @@ Module Module_Main
                     SendData("QUIT" & vbCrLf)
                     ReceiveData()
                     client.Close()
-                    retValue = 101
-                    Return retValue
+                    Return 101
                 End If
             End If
 
@@ -840,8 +821,7 @@ Module Module_Main
                         SendData("QUIT" & vbCrLf)
                         ReceiveData()
                         client.Close()
-                        retValue = 104
-                        Return retValue
+                        Return 104
                     Else
                         If cMailNo = 0 Then
                             buffer = DirectCast(uidlValue.Clone(), Byte())
@@ -861,8 +841,7 @@ Module Module_Main
                             SendData("QUIT" & vbCrLf)
                             ReceiveData()
                             client.Close()
-                            retValue = 102
-                            Return retValue
+                            Return 102
                     End Select
 
                     tmpUidl = strUidl
@@ -885,8 +864,7 @@ Module Module_Main
                     SendData("QUIT" & vbCrLf)
                     ReceiveData()
                     client.Close()
-                    retValue = 103
-                    Return retValue
+                    Return 103
                 End If
             Else
                 cMailNo = 1
@@ -917,15 +895,13 @@ Module Module_Main
                     SendData("QUIT" & vbCrLf)
                     ReceiveData()
                     client.Close()
-                    retValue = -1
-                    Return retValue
+                    Return -1
                 End If
             Else
                 SendData("QUIT" & vbCrLf)
                 ReceiveData()
                 client.Close()
-                retValue = 103
-                Return retValue
+                Return 103
             End If
 
             For lngMailNo = cMailNo To lngMailCount
@@ -955,8 +931,7 @@ Module Module_Main
                         SendData("QUIT" & vbCrLf)
                         ReceiveData()
                         client.Close()
-                        retValue = 104
-                        Return retValue
+                        Return 104
                     Else
                         If uFlag = 0 Then
                             buffer = DirectCast(value.Clone(), Byte())
@@ -987,12 +962,10 @@ Module Module_Main
                 tmpHeader = RecvBufText
 
                 ' 変数の初期化
-                lngHeaderID = CInt(lngMailNo.ToString)
+                lngHeaderID = lngMailNo
 
                 'ヘッダーの中身を小文字変換
-                Dim ReadStr As String
-                ReadStr = Nothing
-                ReadStr = tmpHeader.ToLower
+                Dim ReadStr As String = tmpHeader.ToLower
 
                 'Header.Date抽出
                 strHeaderDate = getDate(tmpHeader, ReadStr)
@@ -1069,8 +1042,7 @@ Module Module_Main
                         SendData("QUIT" & vbCrLf)
                         ReceiveData()
                         client.Close()
-                        retValue = 103
-                        Return retValue
+                        Return 103
                     End If
                 Else
                     'Header.Content-Type抽出
@@ -1090,8 +1062,7 @@ Module Module_Main
                         SendData("QUIT" & vbCrLf)
                         ReceiveData()
                         client.Close()
-                        retValue = 104
-                        Return retValue
+                        Return 104
                     End If
                     SendData("LIST " & lngMailNo.ToString & vbCrLf)
                     ReceiveData()
@@ -1106,8 +1077,7 @@ Module Module_Main
                         SendData("QUIT" & vbCrLf)
                         ReceiveData()
                         client.Close()
-                        retValue = 103
-                        Return retValue
+                        Return 103
                     End If
 
                     ' Columns 8 and 9 repeat the number and the size zero-padded (42 becomes
@@ -1135,9 +1105,9 @@ Module Module_Main
             ' loop that runs to the end, lngMailNo is lngMailCount + 1.
             If MsgReceiveFlag = 1 Then
                 If cancelFlag = 0 Then
-                    retValue = UidlCopy(rid, 0)
+                    UidlCopy(rid, 0)
                 Else
-                    retValue = UidlCopy(rid, lngMailNo - 1)
+                    UidlCopy(rid, lngMailNo - 1)
                 End If
             End If
         Else
@@ -1148,13 +1118,10 @@ Module Module_Main
                 _stream = client.GetStream()
                 ' SSL ストリームを作成する
                 _sslstream = New System.Net.Security.SslStream(_stream, False, AddressOf ValidateServerCertificate, Nothing)
-                'the Certificate Validation
-                Dim targetHost As String = strPOP3ServerName
                 ' SSL/TLS 通信をおこなう(SSLで良い場合目的のサーバー名のみで可 System.Authentication.SslProtocols.Auto)
-                _sslstream.AuthenticateAsClient(targetHost)
+                _sslstream.AuthenticateAsClient(strPOP3ServerName)
             Catch ex As Exception
-                retValue = 100
-                Return retValue
+                Return 100
             End Try
 
             ' ログイン
@@ -1177,8 +1144,7 @@ Module Module_Main
                     rMsg = ReadMessage(_sslstream)
                     _sslstream.Close()
                     client.Close()
-                    retValue = 101
-                    Return retValue
+                    Return 101
                 End If
             Else
                 msg = System.Text.Encoding.UTF8.GetBytes("QUIT" & vbCrLf)
@@ -1187,8 +1153,7 @@ Module Module_Main
                 rMsg = ReadMessage(_sslstream)
                 _sslstream.Close()
                 client.Close()
-                retValue = 101
-                Return retValue
+                Return 101
             End If
 
             If MsgReceiveFlag <> 0 Then
@@ -1214,8 +1179,7 @@ Module Module_Main
                         rMsg = ReadMessage(_sslstream)
                         _sslstream.Close()
                         client.Close()
-                        retValue = 104
-                        Return retValue
+                        Return 104
                     Else
                         If cMailNo = 0 Then
                             buffer = DirectCast(uidlValue.Clone(), Byte())
@@ -1244,8 +1208,7 @@ Module Module_Main
                     rMsg = ReadMessage(_sslstream)
                     _sslstream.Close()
                     client.Close()
-                    retValue = 103
-                    Return retValue
+                    Return 103
                 End If
             Else
                 cMailNo = 1
@@ -1275,8 +1238,7 @@ Module Module_Main
                     rMsg = ReadMessage(_sslstream)
                     _sslstream.Close()
                     client.Close()
-                    retValue = -1
-                    Return retValue
+                    Return -1
                 End If
             Else
                 msg = System.Text.Encoding.UTF8.GetBytes("QUIT" & vbCrLf)
@@ -1285,8 +1247,7 @@ Module Module_Main
                 rMsg = ReadMessage(_sslstream)
                 _sslstream.Close()
                 client.Close()
-                retValue = 103
-                Return retValue
+                Return 103
             End If
 
             For lngMailNo = cMailNo To lngMailCount
@@ -1316,8 +1277,7 @@ Module Module_Main
                         rMsg = ReadMessage(_sslstream)
                         _sslstream.Close()
                         client.Close()
-                        retValue = 104
-                        Return retValue
+                        Return 104
                     Else
                         If uFlag = 0 Then
                             buffer = DirectCast(value.Clone(), Byte())
@@ -1334,13 +1294,11 @@ Module Module_Main
                 tmpHeader = RecvBufText
 
                 '変数の初期化
-                lngHeaderID = CInt(lngMailNo.ToString)
+                lngHeaderID = lngMailNo
 
                 'ルールの早期適用
                 'ヘッダーの中身を小文字変換
-                Dim ReadStr As String
-                ReadStr = Nothing
-                ReadStr = tmpHeader.ToLower
+                Dim ReadStr As String = tmpHeader.ToLower
 
                 'Header.Date抽出
                 strHeaderDate = getDate(tmpHeader, ReadStr)
@@ -1410,8 +1368,7 @@ Module Module_Main
                         rMsg = ReadMessage(_sslstream)
                         _sslstream.Close()
                         client.Close()
-                        retValue = 103
-                        Return retValue
+                        Return 103
                     End If
                 Else
                     'Header.Content-Type抽出
@@ -1428,8 +1385,7 @@ Module Module_Main
                         rMsg = ReadMessage(_sslstream)
                         _sslstream.Close()
                         client.Close()
-                        retValue = 104
-                        Return retValue
+                        Return 104
                     End If
                     msg = System.Text.Encoding.UTF8.GetBytes("LIST " & lngMailNo.ToString & vbCrLf)
                     _sslstream.Write(msg)
@@ -1447,8 +1403,7 @@ Module Module_Main
                         rMsg = ReadMessage(_sslstream)
                         _sslstream.Close()
                         client.Close()
-                        retValue = 103
-                        Return retValue
+                        Return 103
                     End If
 
                     FMailDel.MailHeaderList.Items.Add(New ListViewItem(New String() {CStr(lngHeaderID), strHeaderFrom, strHeaderSubject, strHeaderDate, strHeaderType, CStr(msgSize),
@@ -1471,9 +1426,9 @@ Module Module_Main
 
             If MsgReceiveFlag = 1 Then
                 If cancelFlag = 0 Then
-                    retValue = UidlCopy(rid, 0)
+                    UidlCopy(rid, 0)
                 Else
-                    retValue = UidlCopy(rid, lngMailNo - 1)
+                    UidlCopy(rid, lngMailNo - 1)
                 End If
             End If
         End If
@@ -1490,9 +1445,7 @@ Module Module_Main
                 End If
             End If
         End If
-        retValue = 0
-
-        Return retValue
+        Return 0
     End Function
 
     'メール文字コードの確認（Subject解釈用）
@@ -2223,15 +2176,9 @@ ErrInstr:
         Dim cMailNo As Short
 
         Dim tmpBuff As String
-        Dim tmpBuff2 As String
-        Dim TextPlainBuff As String
-        Dim tmpSize As String
 
         Dim RecvBufText As String
-        TextPlainBuff = ""
         tmpBuff = ""
-        tmpBuff2 = ""
-        tmpSize = ""
 
         If blnSslReceive = False Then
             'Message.Header取得
@@ -2466,12 +2413,6 @@ ErrInstr:
     SendDelete(ByVal TargetMailNo As Integer) As Short
         '20211007
         Dim client As New System.Net.Sockets.TcpClient
-        Dim buffer As Byte() = Nothing
-
-        Dim tmpBuff As String = ""
-        Dim tmpBuff2 As String = ""
-        Dim TextPlainBuff As String = ""
-        Dim tmpSize As String = ""
 
         '送信
         Try
@@ -2514,12 +2455,6 @@ ErrInstr:
     Public Function SendQuit() As Short
         '20211007
         Dim client As New System.Net.Sockets.TcpClient
-        Dim buffer As Byte() = Nothing
-
-        Dim tmpBuff As String = ""
-        Dim tmpBuff2 As String = ""
-        Dim TextPlainBuff As String = ""
-        Dim tmpSize As String = ""
 
         '送信
         Try
@@ -3048,7 +2983,7 @@ ErrInstr:
                     ' looked up case-sensitively among Jan to Dec. An unknown month gives "00",
                     ' and a double space shifts the fields; either way ParseExact fails and the
                     ' raw text is returned.
-                    dateF = strArray(0).ToString.PadLeft(2, "0"c) + " " _
+                    dateF = strArray(0).PadLeft(2, "0"c) + " " _
                             + (Array.IndexOf(conv.AbbreviatedMonthNames, strArray(1)) + 1).ToString.PadLeft(2, "0"c) + " " + strArray(2) + " " + strArray(3)
                     pPos = "dd MM yyyy HH:mm:ss"
                     Return CStr(Date.ParseExact(dateF, pPos, Nothing))
@@ -3687,7 +3622,7 @@ ErrProc:
             Exit Function
         End If
 
-        getCurrency = CStr(Str(CDec(Mid(tmpStr, startNumPos, (endNumPos - startNumPos) + 1))))
+        getCurrency = Str(CDec(Mid(tmpStr, startNumPos, (endNumPos - startNumPos) + 1)))
 
     End Function
 
@@ -3793,7 +3728,7 @@ ErrProc:
             j = 0
             'テーブルの行毎にループ
             For i = 1 To mailTextNo
-                trmStr = CStr(mailText(i).TrimStart)
+                trmStr = mailText(i).TrimStart
                 If Separator = 1 Then
                     colonPos = CShort(trmStr.IndexOf(":"))     ':区切りの場合
                 ElseIf Separator = 2 Then
