@@ -216,7 +216,7 @@ Partial Friend Class FMailDel
         Dim normal_version, current_version As Integer
         Try
             strAppDataPath = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) & "\Pelvolor\BitDelete4"
-            userProfile = System.Environment.GetFolderPath(System.Environment.SpecialFolder.UserProfile) & "\AppData\Local\VisualStore\Program Files\BitDelete4"
+            userProfile = System.Environment.GetFolderPath(System.Environment.SpecialFolder.UserProfile) & "\AppData\Local\VirtualStore\Program Files\BitDelete4"
             If Not System.IO.Directory.Exists(strAppDataPath) Then
                 System.IO.Directory.CreateDirectory(strAppDataPath & "\")
             End If

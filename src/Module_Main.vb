@@ -15,7 +15,7 @@ Module Module_Main
     Public Const EXE_FILE_NAME As String = "BitDelete4.exe"
     Public Const LOG_FILE_NAME As String = "bdLog.nbs"
     Public Const SYS_FILE_NAME As String = "bdReg.nbs"
-    Public Const DEFAULT_CHARASET As String = "iso-2202-jp"
+    Public Const DEFAULT_CHARSET As String = "iso-2022-jp"
     Public Const REGPASS As String = "<REG_DB_PASSWORD>"
 
     ''' <summary>

@@ -12,7 +12,7 @@ Public Class StartTests
                    SaveRule(0, "enabled rule")
                    SaveRule(1, "disabled rule", enabled:="0")
                    ClassRegistry.setWindowPos("0,30,40,900,600")
-                   Dim earlierVersion As String = Environment.GetFolderPath(Environment.SpecialFolder.UserProfile) & "/AppData/Local/VisualStore/Program Files/BitDelete4"
+                   Dim earlierVersion As String = Environment.GetFolderPath(Environment.SpecialFolder.UserProfile) & "/AppData/Local/VirtualStore/Program Files/BitDelete4"
                    IO.Directory.CreateDirectory(earlierVersion)
                    IO.File.WriteAllText(earlierVersion & "/bdReg.nbs", "earlier version")
                    IO.File.Delete(regFileName)
