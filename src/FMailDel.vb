@@ -10,7 +10,7 @@ Partial Friend Class FMailDel
         StopFlag = 1 'Include 通信処理用モジュール
     End Sub
     Private Sub DeleteMail()
-        Dim DelList(), intListCount As Integer, intCnt, lngMailNo As Integer
+        Dim DelList(), intListCount As Integer, intCnt, RowNo As Integer
         Dim ListNo As Integer, ReturnFlag As Short
 
         intCnt = MailHeaderList.Items.Count
@@ -41,10 +41,10 @@ Partial Friend Class FMailDel
                 If ReturnFlag <> 0 Then Exit For
                 intCnt = MailHeaderList.Items.Count
                 '一時保存していたリスト情報（メールNo）と一致するリストの箇所を削除
-                For lngMailNo = 0 To intCnt - 1
+                For RowNo = 0 To intCnt - 1
                     Try
-                        If CDbl(MailHeaderList.Items.Item(lngMailNo).Text) = DelList(ListNo) Then
-                            MailHeaderList.Items.RemoveAt(lngMailNo)
+                        If CDbl(MailHeaderList.Items.Item(RowNo).Text) = DelList(ListNo) Then
+                            MailHeaderList.Items.RemoveAt(RowNo)
                             intCnt = intCnt - 1
                         End If
                     Catch ex As Exception

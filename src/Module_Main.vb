@@ -1467,17 +1467,17 @@ Module Module_Main
             End If
 
             If index >= 0 Then
-                Dim crlfPos As Integer = str.IndexOf(";"c, index)
-                Dim crlfPos2 As Integer = str.IndexOf(vbCrLf, index)
+                Dim semicolonPos As Integer = str.IndexOf(";"c, index)
+                Dim crlfPos As Integer = str.IndexOf(vbCrLf, index)
                 index = index + pos
                 Dim charsetTemp As String
 
-                If crlfPos = -1 And crlfPos2 >= 0 Then
-                    charsetTemp = str.Substring(index, crlfPos2 - index).Trim
-                ElseIf crlfPos > crlfPos2 Then
-                    charsetTemp = str.Substring(index, crlfPos2 - index).Trim
-                ElseIf crlfPos < crlfPos2 Then
+                If semicolonPos = -1 And crlfPos >= 0 Then
                     charsetTemp = str.Substring(index, crlfPos - index).Trim
+                ElseIf semicolonPos > crlfPos Then
+                    charsetTemp = str.Substring(index, crlfPos - index).Trim
+                ElseIf semicolonPos < crlfPos Then
+                    charsetTemp = str.Substring(index, semicolonPos - index).Trim
                 Else
                     Return ""
                 End If
